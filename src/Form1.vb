@@ -150,11 +150,11 @@ Public Class Form1
         Me.Close()
     End Sub
 
-    Private Sub RichTextBox1_TextChanged(sender As Object, e As EventArgs) Handles Output.TextChanged
+    Private Sub Output_TextChanged(sender As Object, e As EventArgs) Handles Output.TextChanged
 
     End Sub
 
-    Private Sub Label2_Click(sender As Object, e As EventArgs) Handles Versionlabel.Click
+    Private Sub Versionlabel_Click(sender As Object, e As EventArgs) Handles Versionlabel.Click
 
     End Sub
 
